@@ -52,7 +52,7 @@ Module Core
         With mEngine
             ' Requires the executable to run from under a \bin\ folder; otherwise LastIndexOf
             ' gives -1 and Substring throws.
-            .SetDebugFile(Application.StartupPath.Substring(0, Application.StartupPath.LastIndexOf("\bin\")) & "\debug.txt")
+            .SetDebugFile(Application.StartupPath.Substring(0, Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin" & IO.Path.DirectorySeparatorChar)) & "\debug.txt")
             .SetBetaKey(mSettings.Username, mSettings.BetaKey)
             If mSettings.Fsaa Then .SetAntialiasing(True, CONST_TV_MULTISAMPLE_TYPE.TV_MULTISAMPLE_4_SAMPLES)
             If mSettings.Fullscreen Then
@@ -68,7 +68,7 @@ Module Core
             .DisplayFPS(True)
             ' It is better to disable VSync during debugging
             .SetVSync(False)
-            .SetSearchDirectory(Application.StartupPath.Substring(0, Application.StartupPath.LastIndexOf("\bin\")) & "\")
+            .SetSearchDirectory(Application.StartupPath.Substring(0, Application.StartupPath.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin" & IO.Path.DirectorySeparatorChar)) & "\")
             ' InputManager reaches the camera through Core.Camera, so it must be fetched before
             ' InputManager.Initialize runs.
             mCamera = .GetCamera
