@@ -66,29 +66,29 @@ Public Class InfoGetter
     End Property
 
     ''' <summary>
-    ''' mSettings takes the form's values only when SaveCheck is checked. Otherwise Settings still
-    ''' returns what LoadInfo read, or defaults.
+    ''' mSettings always takes the form's values, so Settings returns what is on screen. They are
+    ''' saved to the temp file only when SaveCheck is checked.
     ''' </summary>
     Private Sub btnProceed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProceedButton.Click
+        Me.mSettings.Username = Me.UsernameText.Text
+        Me.mSettings.BetaKey = Me.BetaKeyText.Text
+
+        'get the choice of interpolation
+        If Me.HermiteChoice.Checked = True Then
+            Me.mSettings.InterpolationMode = SimpleSky.InterpolationModes.Hermite
+        Else
+            Me.mSettings.InterpolationMode = SimpleSky.InterpolationModes.Linear
+        End If
+
+        'set the other values
+        Me.mSettings.SkyRoundness = Me.RoundnessChooser.Value
+        Me.mSettings.Stacks = Me.StacksChooser.Value
+        Me.mSettings.Slices = Me.SlicesChooser.Value
+        Me.mSettings.Fullscreen = Me.FullscreenCheck.Checked
+        Me.mSettings.Fsaa = Me.FsaaCheck.Checked
+
         'save info if needed
         If Me.SaveCheck.Checked = True Then
-            Me.mSettings.Username = Me.UsernameText.Text
-            Me.mSettings.BetaKey = Me.BetaKeyText.Text
-
-            'get the choice of interpolation
-            If Me.HermiteChoice.Checked = True Then
-                Me.mSettings.InterpolationMode = SimpleSky.InterpolationModes.Hermite
-            Else
-                Me.mSettings.InterpolationMode = SimpleSky.InterpolationModes.Linear
-            End If
-
-            'set the other values
-            Me.mSettings.SkyRoundness = Me.RoundnessChooser.Value
-            Me.mSettings.Stacks = Me.StacksChooser.Value
-            Me.mSettings.Slices = Me.SlicesChooser.Value
-            Me.mSettings.Fullscreen = Me.FullscreenCheck.Checked
-            Me.mSettings.Fsaa = Me.FsaaCheck.Checked
-
             Me.SaveInfo()
         End If
     End Sub
