@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' Jobs 2 and 3: the engine's start and the world it builds.
+''' The engine's start and the world it builds.
 ''' </summary>
 Public Class EngineTests
 

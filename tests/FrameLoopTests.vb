@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Jobs 4 and 8: the frame loop runs while the program is idle, and ends with the program.
+''' The frame loop runs while the program is idle, and ends with the program.
 ''' </summary>
 Public Class FrameLoopTests
 

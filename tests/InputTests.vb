@@ -1,8 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Jobs 5, 6 and 7: the camera, the clouds' tiling and the environment mode, from the keyboard and
-''' mouse.
+''' The camera, the clouds' tiling and the environment mode, from the keyboard and mouse.
 ''' </summary>
 Public Class InputTests
 

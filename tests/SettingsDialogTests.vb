@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' Job 1: the settings dialog.
+''' The settings dialog.
 ''' </summary>
 Public Class SettingsDialogTests
 
