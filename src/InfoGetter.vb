@@ -69,7 +69,7 @@ Public Class InfoGetter
     ''' mSettings always takes the form's values, so Settings returns what is on screen. They are
     ''' saved to the temp file only when SaveCheck is checked.
     ''' </summary>
-    Private Sub btnProceed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProceedButton.Click
+    Private Sub ProceedButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProceedButton.Click
         Me.mSettings.Username = Me.UsernameText.Text
         Me.mSettings.BetaKey = Me.BetaKeyText.Text
 
