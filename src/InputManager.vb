@@ -42,20 +42,20 @@ Module InputManager
         Dim wantsLess As Boolean = Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_LEFTSHIFT)
         ' Scaled by elapsed time so speed does not depend on frame rate. Cloud tiling reuses the
         ' same amount.
-        Dim tilingMoveAmount As Single = 0.5F * Core.Engine.TimeElapsed
-        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_S) Then Core.Camera.MoveRelative(-tilingMoveAmount, 0, 0)
-        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_W) Then Core.Camera.MoveRelative(tilingMoveAmount, 0, 0)
-        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_A) Then Core.Camera.MoveRelative(0, 0, -tilingMoveAmount)
-        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_D) Then Core.Camera.MoveRelative(0, 0, tilingMoveAmount)
-        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_Q) Then Core.Camera.MoveRelative(0, -tilingMoveAmount, 0)
-        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_E) Then Core.Camera.MoveRelative(0, tilingMoveAmount, 0)
+        Dim moveAmount As Single = 0.5F * Core.Engine.TimeElapsed
+        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_S) Then Core.Camera.MoveRelative(-moveAmount, 0, 0)
+        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_W) Then Core.Camera.MoveRelative(moveAmount, 0, 0)
+        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_A) Then Core.Camera.MoveRelative(0, 0, -moveAmount)
+        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_D) Then Core.Camera.MoveRelative(0, 0, moveAmount)
+        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_Q) Then Core.Camera.MoveRelative(0, -moveAmount, 0)
+        If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_E) Then Core.Camera.MoveRelative(0, moveAmount, 0)
 
         ' Clouds tiling
         If Inputs.IsKeyPressed(CONST_TV_KEY.TV_KEY_T) Then
             Dim tileXY As TV_2DVECTOR = World.Sky.CloudsTiling
             ' CInt rounds before the division, so tiling changes in whole thousandths. For
             ' example, an amount of 8 gives ±0.008, and an amount below 0.5 gives no change.
-            tileXY.x += CInt(IIf(wantsLess, -tilingMoveAmount, tilingMoveAmount)) / 1000.0F
+            tileXY.x += CInt(IIf(wantsLess, -moveAmount, moveAmount)) / 1000.0F
             ' Tiling is kept between 0.5 and 3.
             If tileXY.x > 3 Then
                 tileXY.x = 3
